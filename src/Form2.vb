@@ -1,0 +1,78 @@
+Imports System.Data.OleDb
+
+Public Class Form2
+
+    Private ReadOnly conn As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=C:\IXMEBEX\DB\IXMEBEX1.accdb")
+    Dim cmd As OleDbCommand
+    Dim originalctr As Integer
+    ReadOnly Property Conn1 As System.Data.OleDb.OleDbConnection
+        Get
+            Return conn
+        End Get
+    End Property
+
+    Private Sub Form2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        CenterToParent()
+        GetNowx()
+    End Sub
+    Private Sub GetNowx()
+        cmd = New OleDbCommand("Select * FROM Booths ORDER BY Booth", Conn1)
+        Dim adp As OleDbDataAdapter = New OleDbDataAdapter()
+        adp.SelectCommand = cmd
+        Dim ds As DataTable = New DataTable()
+        adp.Fill(ds)
+        DataGridView1.DataSource = ds
+        DataGridView1.Columns(0).Visible = False
+
+        DataGridView1.Columns(3).DefaultCellStyle.Format = "C"
+        DataGridView1.Columns(3).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+        ' The grid ends with an empty new-row placeholder, so this is the index of the last loaded
+        ' row. Rows above it were added in the grid. Example: 5 loaded rows give Count 6 and
+        ' originalctr 4.
+        originalctr = DataGridView1.Rows.Count - 2
+    End Sub
+
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        ' Stops at Count - 2 so the empty placeholder row is never saved.
+        For i = 0 To DataGridView1.Rows.Count - 2
+            Dim myid = DataGridView1.Rows(i).Cells(0).Value
+            Dim mybooth = DataGridView1.Rows(i).Cells(1).Value
+            Dim mydesc = DataGridView1.Rows(i).Cells(2).Value
+            Dim myrent = DataGridView1.Rows(i).Cells(3).Value
+            If mybooth.length > 4 Then
+                mybooth = mybooth.Substring(0, 4)
+            End If
+
+            If IsDBNull(myrent) Then
+                myrent = 0
+            End If
+            Dim strQuery As String
+            If i > originalctr Then
+                strQuery = "INSERT Into [Booths] (Booth, [Desc], Rent) VALUES (?, ?, ?);"
+            Else
+                strQuery = "Update Booths Set Booths.Booth = ?, Booths.Desc = ?, Booths.Rent = ? where Booths.ID = ?;"
+            End If
+            cmd = New OleDbCommand(strQuery, Conn1)
+            ' OLE DB binds parameters by position, not name, so they must be added in the order of
+            ' the ? marks.
+            cmd.Parameters.AddWithValue("@Booth", mybooth)
+            cmd.Parameters.AddWithValue("@Desc", mydesc)
+            cmd.Parameters.AddWithValue("@Rent", myrent)
+            ' ID goes last to match the WHERE placeholder of the UPDATE.
+            If i <= originalctr Then
+                cmd.Parameters.AddWithValue("@ID", myid)
+            End If
+
+            Conn1.Open()
+            Dim cmdText = cmd.CommandText
+            cmd.ExecuteNonQuery()
+            Conn1.Close()
+        Next
+
+        Me.Close()
+    End Sub
+
+    Private Sub DataGridView1_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
+    End Sub
+
+End Class
