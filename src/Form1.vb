@@ -50,6 +50,9 @@ Public Class Form1
         da.SelectCommand = cmd
         Dim dt = New DataTable()
         da.Fill(dt)
+        ' Mono's grid drops a row typed into its own new row, so a blank row of the table stands in
+        ' for it, and ChangedIt adds the next one.
+        dt.DefaultView.AllowNew = False : dt.Rows.Add()
         DataGridView1.DataSource = dt
         DataGridView1.Columns(3).MinimumWidth = 187
         ' Column 0 is Lineid, column 5 is status and column 6 is the update flag. They are hidden
@@ -258,6 +261,7 @@ Public Class Form1
     Private Sub DataGridView1_CellLeave(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellLeave
     End Sub
     Private Sub ChangedIt(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellValueChanged
+        If e.RowIndex = DataGridView1.Rows.Count - 1 Then DataGridView1.DataSource.Rows.Add()
         Try 'If cell changed < 5 this is an existing row in DGV,
             ' Any user edit in columns 0-4 flags the row for Save. Columns 5 and 6 hold status and
             ' the update flag, which are set by code. The Try covers a missing current cell.

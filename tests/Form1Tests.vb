@@ -39,4 +39,36 @@ Public Class Form1Tests
         GetType(Control).GetMethod("OnLostFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.Controls("TextBox3"), {EventArgs.Empty})
         Assert.Equal(4, Grid(f).Rows.Count)
     End Sub
+
+    <Fact>
+    Sub ANewRowTakesTheLastDateUsedAndABadDateRevertsToIt()
+        Dim g = Grid(Start())
+        Dim firstOfMonth = Today.ToString("MM/01/yyyy")
+        g.CurrentCell = g.Rows(2).Cells(1)
+        Assert.Equal(firstOfMonth, g.Rows(2).Cells(1).Value)
+        Enter(g, 2, 1, "13/45/2026")
+        Assert.Equal(firstOfMonth, g.Rows(2).Cells(1).Value)
+        Enter(g, 2, 1, "1/2/26")
+        Assert.Equal(firstOfMonth, g.Rows(2).Cells(1).Value)
+        Assert.Equal("1", g.Rows(2).Cells(6).Value)
+    End Sub
+
+    <Fact>
+    Sub SaveInsertsNewRowsUpdatesEditedOnesAndDeletesZeroAmounts()
+        Dim f = Start(), g = Grid(f)
+        Enter(g, 0, 4, 0D)
+        Enter(g, 1, 3, "Oak chair set")
+        Enter(g, 1, 4, 130D)
+        g.CurrentCell = g.Rows(2).Cells(1)
+        Enter(g, 2, 2, "ABCDE")
+        Enter(g, 2, 3, New String("x"c, 45))
+        Enter(g, 2, 4, 25D)
+        Click(f, "Button1")
+        Dim t = Run("SELECT DateofSale, Booth, Item, SalesAmt, Status FROM Receipt WHERE DateofSale >= ? ORDER BY Lineid", Today.ToString("yyyyMM01"))
+        Assert.Equal(2, t.Rows.Count)
+        Assert.Equal({Today.ToString("yyyyMM01"), "A1", "Oak chair set", 130D, 1L}, t.Rows(0).ItemArray)
+        Assert.Equal({Today.ToString("yyyyMM01"), "ABCD", New String("x"c, 40), 25D, 0L}, t.Rows(1).ItemArray)
+        Assert.Equal("ABCD", g.Rows(0).Cells(2).Value)
+        Assert.Equal(Color.Red, g.Rows(0).Cells(2).Style.BackColor)
+    End Sub
 End Class

@@ -47,6 +47,12 @@ Module Shop
         Return f.Controls("DataGridView1")
     End Function
 
+    ''' <summary>Puts the grid's cursor on a cell, as a click does, and gives the cell a value.</summary>
+    Sub Enter(g As DataGridView, row As Integer, column As Integer, value As Object)
+        g.CurrentCell = g.Rows(row).Cells(column)
+        g.CurrentCell.Value = value
+    End Sub
+
     Sub Click(f As Form, button As String)
         CType(f.Controls(button), Button).PerformClick()
     End Sub
