@@ -71,4 +71,21 @@ Public Class Form1Tests
         Assert.Equal("ABCD", g.Rows(0).Cells(2).Value)
         Assert.Equal(Color.Red, g.Rows(0).Cells(2).Style.BackColor)
     End Sub
+
+    <Fact>
+    Sub ReportWritesAStatementPerBoothAndTheSummaryTwice()
+        Booth("B2", "Books", 150)
+        Receipt(Today, "B2", "Atlas set", 1000, 1)
+        Dim f = Start()
+        Click(f, "Button4")
+        Click(f, "Button4")
+        Dim sales = IO.File.ReadAllText("C:/IXMEBEX/REPORTS/Sales.txt")
+        Dim sumry = IO.File.ReadAllLines("C:/IXMEBEX/REPORTS/Sumry.txt")
+        Assert.Equal(3, sales.Split(ControlChars.FormFeed).Length - 1)
+        Assert.Contains("Booth: B2  Books", sales)
+        Assert.Contains(Space(46) & "Less 10%        -100.00" & vbLf & Space(46) & "Less Rent       -150.00" & vbLf & Space(46) & "Net              750.00", sales)
+        Assert.Equal("   1,000.00        100.00        150.00        250.00   B2  Books", sumry(4))
+        Assert.Equal("   1,160.50        116.05        300.00        369.63", sumry.Last())
+        Assert.Equal(Today.ToString("MM/dd/yyyy"), Grid(f).Rows(0).Cells(1).Value)
+    End Sub
 End Class
