@@ -380,7 +380,7 @@ Public Class Form1
             If dt.Rows.Count = 0 Then 'FIND AND MODIFY MISSING BOOTH RECORDS
                 DataGridView1.Rows(i).Cells(2).Style.BackColor = Color.Red
                 DataGridView1.Rows(i).Cells(5).Value = 0
-                DataGridView1.CurrentRow.Cells(6).Value = "1"
+                DataGridView1.Rows(i).Cells(6).Value = "1"
             Else
                 DataGridView1.Rows(i).Cells(2).Style.BackColor = Color.Empty
                 DataGridView1.Rows(i).Cells(5).Value = 1

@@ -21,6 +21,9 @@ Public Class Form2
         adp.SelectCommand = cmd
         Dim ds As DataTable = New DataTable()
         adp.Fill(ds)
+        ' Mono's grid drops a row typed into its own new row, so a blank row of the table stands in
+        ' for it, and CellValueChanged adds the next one.
+        ds.DefaultView.AllowNew = False : ds.Rows.Add()
         DataGridView1.DataSource = ds
         DataGridView1.Columns(0).Visible = False
 
@@ -70,6 +73,10 @@ Public Class Form2
         Next
 
         Me.Close()
+    End Sub
+
+    Private Sub DataGridView1_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellValueChanged
+        If e.RowIndex = DataGridView1.Rows.Count - 1 Then DataGridView1.DataSource.Rows.Add()
     End Sub
 
     Private Sub DataGridView1_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
