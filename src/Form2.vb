@@ -22,10 +22,13 @@ Public Class Form2
         Dim ds As DataTable = New DataTable()
         adp.Fill(ds)
         ' Mono's grid drops a row typed into its own new row, so a blank row of the table stands in
-        ' for it, and CellValueChanged adds the next one.
+        ' for it, and CellValueChanged adds the next one. Column Blank marks it, so that a sorted
+        ' grid keeps it last.
         ds.DefaultView.AllowNew = False : ds.Rows.Add()
+        ds.Columns.Add("Blank", GetType(Integer), "IIF(ID IS NULL AND Booth IS NULL AND [Desc] IS NULL AND Rent IS NULL, 1, 0)")
         DataGridView1.DataSource = ds
         DataGridView1.Columns(0).Visible = False
+        DataGridView1.Columns(4).Visible = False
 
         DataGridView1.Columns(3).DefaultCellStyle.Format = "C"
         DataGridView1.Columns(3).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
@@ -42,6 +45,9 @@ Public Class Form2
             Dim mybooth = DataGridView1.Rows(i).Cells(1).Value
             Dim mydesc = DataGridView1.Rows(i).Cells(2).Value
             Dim myrent = DataGridView1.Rows(i).Cells(3).Value
+            If IsDBNull(mybooth) Then
+                mybooth = ""
+            End If
             If mybooth.length > 4 Then
                 mybooth = mybooth.Substring(0, 4)
             End If
@@ -50,7 +56,9 @@ Public Class Form2
                 myrent = 0
             End If
             Dim strQuery As String
-            If i > originalctr Then
+            ' A row without an ID was added in the grid. Sorting moves rows, so their position does
+            ' not tell.
+            If IsDBNull(myid) Then
                 strQuery = "INSERT Into [Booths] (Booth, [Desc], Rent) VALUES (?, ?, ?);"
             Else
                 strQuery = "Update Booths Set Booths.Booth = ?, Booths.Desc = ?, Booths.Rent = ? where Booths.ID = ?;"
@@ -62,14 +70,17 @@ Public Class Form2
             cmd.Parameters.AddWithValue("@Desc", mydesc)
             cmd.Parameters.AddWithValue("@Rent", myrent)
             ' ID goes last to match the WHERE placeholder of the UPDATE.
-            If i <= originalctr Then
+            If Not IsDBNull(myid) Then
                 cmd.Parameters.AddWithValue("@ID", myid)
             End If
 
             Conn1.Open()
-            Dim cmdText = cmd.CommandText
-            cmd.ExecuteNonQuery()
-            Conn1.Close()
+            Try
+                Dim cmdText = cmd.CommandText
+                cmd.ExecuteNonQuery()
+            Finally
+                Conn1.Close()
+            End Try
         Next
 
         Me.Close()
@@ -77,6 +88,10 @@ Public Class Form2
 
     Private Sub DataGridView1_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellValueChanged
         If e.RowIndex = DataGridView1.Rows.Count - 1 Then DataGridView1.DataSource.Rows.Add()
+    End Sub
+
+    Private Sub DataGridView1_Sorted(sender As Object, e As EventArgs) Handles DataGridView1.Sorted
+        DataGridView1.DataSource.DefaultView.Sort = "Blank, " & DataGridView1.DataSource.DefaultView.Sort
     End Sub
 
     Private Sub DataGridView1_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick

@@ -39,4 +39,19 @@ Public Class BoothTests
         Assert.Equal({"A1", "Antiques", 150D}, t.Rows(1).ItemArray)
         Assert.Equal({"LONG", DBNull.Value, 0D}, t.Rows(2).ItemArray)
     End Sub
+
+    <Fact>
+    Sub Form2SavesNewRowsByIdAfterASortAndTakesAnEmptyBooth()
+        Dim f As New IXMEBEX.Form2
+        f.Show()
+        Dim g = Grid(f)
+        Enter(g, 2, 1, "C3")
+        Enter(g, 3, 2, "Spare")
+        g.Sort(g.Columns(1), ComponentModel.ListSortDirection.Ascending)
+        Click(f, "Button1")
+        Dim t = Run("SELECT Booth, [Desc] FROM Booths ORDER BY ID")
+        Assert.Equal(4, t.Rows.Count)
+        Assert.Equal({"", "Spare"}, t.Rows(2).ItemArray)
+        Assert.Equal({"C3", DBNull.Value}, t.Rows(3).ItemArray)
+    End Sub
 End Class
