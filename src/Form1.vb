@@ -51,8 +51,10 @@ Public Class Form1
         Dim dt = New DataTable()
         da.Fill(dt)
         ' Mono's grid drops a row typed into its own new row, so a blank row of the table stands in
-        ' for it, and ChangedIt adds the next one.
+        ' for it, and ChangedIt adds the next one. Column Blank marks it, so that a sorted grid
+        ' keeps it last.
         dt.DefaultView.AllowNew = False : dt.Rows.Add()
+        dt.Columns.Add("Blank", GetType(Integer), "IIF(Lineid IS NULL AND DateofSale IS NULL AND Booth IS NULL AND Item IS NULL AND SalesAmt IS NULL, 1, 0)")
         DataGridView1.DataSource = dt
         DataGridView1.Columns(3).MinimumWidth = 187
         ' Column 0 is Lineid, column 5 is status and column 6 is the update flag. They are hidden
@@ -60,13 +62,14 @@ Public Class Form1
         DataGridView1.Columns(0).Visible = False
         DataGridView1.Columns(5).Visible = False
         DataGridView1.Columns(6).Visible = False
+        DataGridView1.Columns(7).Visible = False
         DataGridView1.Columns(4).DefaultCellStyle.Format = "C"
         DataGridView1.Columns(4).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         DataGridView1.Columns(1).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
         DataGridView1.Columns(2).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
         DataGridView1.Columns(3).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
         ' Index of the last row loaded from the table. The -2 skips the grid's trailing new-row
-        ' placeholder. Save inserts rows above this index and updates the rest.
+        ' placeholder.
         originalctr = DataGridView1.Rows.Count - 2
         Dim a As Double
         For i As Integer = 0 To DataGridView1.Rows.Count - 2
@@ -106,97 +109,104 @@ Public Class Form1
         ' Getname calls ExecuteReader, which needs the shared connection already open. A Fill on a
         ' closed connection opens and closes it by itself.
         conn.Open()
-        Dim SRPT As String = ""
-        SRPT = SalesReport
         Dim fs As System.IO.StreamWriter
-        fs = New IO.StreamWriter(SRPT)
-        Dim SUMRPT As String = ""
-        SUMRPT = SumryReport
         Dim ft As System.IO.StreamWriter
-        ft = New IO.StreamWriter(SUMRPT)
+        ' Finally closes the files and the connection even when a row cannot be printed, so that
+        ' Save and the next report can open them again.
+        Try
+            Dim SRPT As String = ""
+            SRPT = SalesReport
+            fs = New IO.StreamWriter(SRPT)
+            Dim SUMRPT As String = ""
+            SUMRPT = SumryReport
+            ft = New IO.StreamWriter(SUMRPT)
 
-        DataGridView1.DataSource = dt
-        DataGridView1.Columns(0).Visible = False
-        originalctr = DataGridView1.Rows.Count - 2
-        Dim b2 As Object = DataGridView1.Rows(0).Cells(2).Value
-        Getname(b2)
+            DataGridView1.DataSource = dt
+            DataGridView1.Columns(0).Visible = False
+            originalctr = DataGridView1.Rows.Count - 2
+            Dim b2 As Object = DataGridView1.Rows(0).Cells(2).Value
+            Getname(b2)
 
-        fs.WriteLine(TextBox2.Text + " to " + TextBox3.Text)
-        fs.WriteLine("Booth: " & b2 & "  " & h3)
-        fs.WriteLine(" ")
-        fs.WriteLine("Date      Item                                                 Amount")
+            fs.WriteLine(TextBox2.Text + " to " + TextBox3.Text)
+            fs.WriteLine("Booth: " & b2 & "  " & h3)
+            fs.WriteLine(" ")
+            fs.WriteLine("Date      Item                                                 Amount")
 
-        ft.WriteLine(TextBox2.Text + " to " + TextBox3.Text)
-        ft.WriteLine(" ")
-        ft.WriteLine("      Sales           10%          Rent           Due   Booth")
+            ft.WriteLine(TextBox2.Text + " to " + TextBox3.Text)
+            ft.WriteLine(" ")
+            ft.WriteLine("      Sales           10%          Rent           Due   Booth")
 
-        Dim minititle As String
-        Dim item As String
-        Dim SalesAmt As Double
-        Dim a As Double
-        Dim b As Double
-        Dim c As Double
-        Dim subtotal As Double
-        Dim au As Double
-        Dim av As Double
-        Dim aw As Double
-        For i As Integer = 0 To DataGridView1.Rows.Count - 2
+            Dim minititle As String
+            Dim item As String
+            Dim SalesAmt As Double
+            Dim a As Double
+            Dim b As Double
+            Dim c As Double
+            Dim subtotal As Double
+            Dim au As Double
+            Dim av As Double
+            Dim aw As Double
+            For i As Integer = 0 To DataGridView1.Rows.Count - 2
 
-            minititle = DataGridView1.Rows(i).Cells(1).Value
-            minititle = minititle + Space(10 - minititle.Length)
-            item = DataGridView1.Rows(i).Cells(3).Value
-            item = item + Space(48 - item.Length)
-            SalesAmt = DataGridView1.Rows(i).Cells(4).Value
-            ' Booth changed: close out the previous booth's statement and summary line using its
-            ' subtotal and a2 rent, then print the header for the new booth.
-            If b2 <> DataGridView1.Rows(i).Cells(2).Value Then
-                ' a is minus the 10% commission, b is minus rent, and c is net. Example: sales
-                ' 1,000.00 and rent 150.00 give a = -100.00, b = -150.00 and c = 750.00. The
-                ' summary Due column prints subtotal - c = 250.00.
-                a = subtotal * -0.1 : b = a2 * -1 : c = subtotal + subtotal * -0.1 + a2 * -1
-                au = au + subtotal : av = av + a : aw = aw + b
-                ft.WriteLine(RSet(Format(subtotal, "###,##0.00"), 11) + "   " + RSet(Format(a * -1, "###,##0.00"), 11) + "   " + RSet(Format(b * -1, "###,##0.00"), 11) + "   " + RSet(Format(subtotal - c, "###,##0.00"), 11) + "   " & b2 & "  " & h3)
-                fs.WriteLine(Space(40))
-                fs.WriteLine(Space(46) + "Total       " + RSet(Format(subtotal, "###,##0.00"), 11))
-                fs.WriteLine(Space(46) + "Less 10%    " + RSet(Format(a, "###,##0.00"), 11))
-                fs.WriteLine(Space(46) + "Less Rent   " + RSet(Format(b, "###,##0.00"), 11))
-                fs.WriteLine(Space(46) + "Net         " + RSet(Format(c, "###,##0.00"), 11))
-                fs.WriteLine(ControlChars.FormFeed)
-                b2 = DataGridView1.Rows(i).Cells(2).Value
-                Getname(b2)
-                subtotal = 0
-                fs.WriteLine(TextBox2.Text + " to " + TextBox3.Text)
-                fs.WriteLine("Booth: " & b2 & "  " & h3)
-                fs.WriteLine(" ")
-                fs.WriteLine("Date      Item                                                 Amount")
-            End If
-            subtotal = subtotal + SalesAmt
-            fs.WriteLine(minititle + item + RSet(Format(SalesAmt, "###,##0.00"), 11))
-        Next
-        ' Same close-out for the last booth, since no later booth change triggers it.
-        a = subtotal * -0.1 : b = a2 * -1 : c = subtotal + subtotal * -0.1 + a2 * -1
-        au = au + subtotal : av = av + a : aw = aw + b
-        ft.WriteLine(RSet(Format(subtotal, "###,##0.00"), 11) + "   " + RSet(Format(a * -1, "###,##0.00"), 11) + "   " + RSet(Format(b * -1, "###,##0.00"), 11) + "   " + RSet(Format(subtotal - c, "###,##0.00"), 11) + "   " & b2 & " " & h3)
-        fs.WriteLine(Space(40))
-        fs.WriteLine(Space(46) + "Total       " + RSet(Format(subtotal, "###,##0.00"), 11))
-        fs.WriteLine(Space(46) + "Less 10%    " + RSet(Format(a, "###,##0.00"), 11))
-        fs.WriteLine(Space(46) + "Less Rent   " + RSet(Format(b, "###,##0.00"), 11))
-        fs.WriteLine(Space(46) + "Net         " + RSet(Format(c, "###,##0.00"), 11))
-        fs.WriteLine(ControlChars.FormFeed)
-        fs.WriteLine("-------------------------------------------------------------------------")
-        ' Commission and rent totals were gathered as negatives and are flipped to print as
-        ' positive.
-        av = av * -1 : aw = aw * -1
-        ' The final Due total is the rent total plus 6% of all sales, not the sum of the per-booth
-        ' Due column. Example: sales 10,000.00 and rent 1,500.00 print 2,100.00.
-        Dim ay As Double = au * 0.06
-        ft.WriteLine(Space(40))
-        ft.WriteLine(RSet(Format(au, "###,##0.00"), 11) + "   " + RSet(Format(av, "###,##0.00"), 11) + "   " + RSet(Format(aw, "###,##0.00"), 11) + "   " + RSet(Format(aw + ay, "###,##0.00"), 11))
-        fs.Close()
-        ft.Close()
-        ' Started only after both writers are closed, so the report files are complete on disk.
-        Process.Start("c:\ixmebex\pdfx.cmd")
-        conn.Close()
+                minititle = DataGridView1.Rows(i).Cells(1).Value
+                minititle = minititle + Space(10 - minititle.Length)
+                item = DataGridView1.Rows(i).Cells(3).Value
+                item = item + Space(48 - item.Length)
+                SalesAmt = DataGridView1.Rows(i).Cells(4).Value
+                ' Booth changed: close out the previous booth's statement and summary line using its
+                ' subtotal and a2 rent, then print the header for the new booth.
+                If b2 <> DataGridView1.Rows(i).Cells(2).Value Then
+                    ' a is minus the 10% commission, b is minus rent, and c is net. Example: sales
+                    ' 1,000.00 and rent 150.00 give a = -100.00, b = -150.00 and c = 750.00. The
+                    ' summary Due column prints subtotal - c = 250.00.
+                    a = subtotal * -0.1 : b = a2 * -1 : c = subtotal + subtotal * -0.1 + a2 * -1
+                    au = au + subtotal : av = av + a : aw = aw + b
+                    ft.WriteLine(RSet(Format(subtotal, "###,##0.00"), 11) + "   " + RSet(Format(a * -1, "###,##0.00"), 11) + "   " + RSet(Format(b * -1, "###,##0.00"), 11) + "   " + RSet(Format(subtotal - c, "###,##0.00"), 11) + "   " & b2 & "  " & h3)
+                    fs.WriteLine(Space(40))
+                    fs.WriteLine(Space(46) + "Total       " + RSet(Format(subtotal, "###,##0.00"), 11))
+                    fs.WriteLine(Space(46) + "Less 10%    " + RSet(Format(a, "###,##0.00"), 11))
+                    fs.WriteLine(Space(46) + "Less Rent   " + RSet(Format(b, "###,##0.00"), 11))
+                    fs.WriteLine(Space(46) + "Net         " + RSet(Format(c, "###,##0.00"), 11))
+                    fs.WriteLine(ControlChars.FormFeed)
+                    b2 = DataGridView1.Rows(i).Cells(2).Value
+                    Getname(b2)
+                    subtotal = 0
+                    fs.WriteLine(TextBox2.Text + " to " + TextBox3.Text)
+                    fs.WriteLine("Booth: " & b2 & "  " & h3)
+                    fs.WriteLine(" ")
+                    fs.WriteLine("Date      Item                                                 Amount")
+                End If
+                subtotal = subtotal + SalesAmt
+                fs.WriteLine(minititle + item + RSet(Format(SalesAmt, "###,##0.00"), 11))
+            Next
+            ' Same close-out for the last booth, since no later booth change triggers it.
+            a = subtotal * -0.1 : b = a2 * -1 : c = subtotal + subtotal * -0.1 + a2 * -1
+            au = au + subtotal : av = av + a : aw = aw + b
+            ft.WriteLine(RSet(Format(subtotal, "###,##0.00"), 11) + "   " + RSet(Format(a * -1, "###,##0.00"), 11) + "   " + RSet(Format(b * -1, "###,##0.00"), 11) + "   " + RSet(Format(subtotal - c, "###,##0.00"), 11) + "   " & b2 & " " & h3)
+            fs.WriteLine(Space(40))
+            fs.WriteLine(Space(46) + "Total       " + RSet(Format(subtotal, "###,##0.00"), 11))
+            fs.WriteLine(Space(46) + "Less 10%    " + RSet(Format(a, "###,##0.00"), 11))
+            fs.WriteLine(Space(46) + "Less Rent   " + RSet(Format(b, "###,##0.00"), 11))
+            fs.WriteLine(Space(46) + "Net         " + RSet(Format(c, "###,##0.00"), 11))
+            fs.WriteLine(ControlChars.FormFeed)
+            fs.WriteLine("-------------------------------------------------------------------------")
+            ' Commission and rent totals were gathered as negatives and are flipped to print as
+            ' positive.
+            av = av * -1 : aw = aw * -1
+            ' The final Due total is the rent total plus 6% of all sales, not the sum of the per-booth
+            ' Due column. Example: sales 10,000.00 and rent 1,500.00 print 2,100.00.
+            Dim ay As Double = au * 0.06
+            ft.WriteLine(Space(40))
+            ft.WriteLine(RSet(Format(au, "###,##0.00"), 11) + "   " + RSet(Format(av, "###,##0.00"), 11) + "   " + RSet(Format(aw, "###,##0.00"), 11) + "   " + RSet(Format(aw + ay, "###,##0.00"), 11))
+            fs.Close()
+            ft.Close()
+            ' Started only after both writers are closed, so the report files are complete on disk.
+            Process.Start("c:\ixmebex\pdfx.cmd")
+        Finally
+            fs?.Close()
+            ft?.Close()
+            conn.Close()
+        End Try
         GetNowx()
 
     End Sub
@@ -223,6 +233,7 @@ Public Class Form1
             a2 = myReader.GetValue(3)
         Catch ex As Exception
         End Try
+        myReader.Close()
     End Sub
     Private Sub TextBox3_TextChanged(sender As Object, e As EventArgs) Handles TextBox3.LostFocus
         GetNowx()
@@ -242,7 +253,7 @@ Public Class Form1
     Private Sub DataGridView1_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellEnter
         ii = DataGridView1.CurrentCell.ColumnIndex
 
-        If ii = 2 Then 'user enters
+        If ii = 2 AndAlso Not IsDBNull(DataGridView1.CurrentRow.Cells(1).Value) Then 'user enters
             ' Entering the booth column records this row's date, converted to YYYYMMDD, as the
             ' default for the next new row.
             LastDateUsed = DataGridView1.CurrentRow.Cells(1).Value
@@ -257,6 +268,10 @@ Public Class Form1
                 DataGridView1.CurrentCell.Value = dd
             End If
         End If
+    End Sub
+    Private Sub DataGridView1_Sorted(sender As Object, e As EventArgs) Handles DataGridView1.Sorted
+        Dim view As DataView = DataGridView1.DataSource.DefaultView
+        If view.Table.Columns.Contains("Blank") Then view.Sort = "Blank, " & view.Sort
     End Sub
     Private Sub DataGridView1_CellLeave(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellLeave
     End Sub
@@ -440,7 +455,13 @@ Public Class Form1
             Dim d6 As Object = DataGridView1.Rows(i).Cells(5).Value
             Dim d7 As Object = DataGridView1.Rows(i).Cells(6).Value
 
-            ' Booth is cut to 4 characters and item to 40 before writing.
+            ' Booth is cut to 4 characters and item to 40 before writing. Empty ones are written as
+            ' empty text, an empty date as the last date used, and a row with an empty amount is
+            ' not written.
+            If IsDBNull(d2) Then d2 = LastDateUsed
+            If IsDBNull(d3) Then d3 = ""
+            If IsDBNull(d4) Then d4 = ""
+            If IsDBNull(d5) Then d5 = 0
             If d3.Length > 4 Then
                 d3 = d3.Substring(0, 4)
             End If
@@ -454,9 +475,9 @@ Public Class Form1
             ' Only flagged rows with an amount above zero are written. Zero-amount rows are
             ' handled by the delete pass below.
             If d7 = "1" AndAlso d5 > 0 Then
-                ' Rows past originalctr were typed in by the user and have no Lineid yet, so they
-                ' are inserted, and their Update field is stored as 0.
-                If (i) > originalctr Then
+                ' Rows typed in by the user have no Lineid yet, so they are inserted, and their
+                ' Update field is stored as 0. Sorting moves rows, so their position does not tell.
+                If IsDBNull(d1) Then
                     d7 = 0
                     str = "INSERT " & "Into [Receipt] (DateofSale, Booth, item, SalesAmt, [Status], [Update]) VALUES (?, ?, ?, ?, ?, ?)" & ";"
                     cmd = New OleDbCommand(str, conn)
@@ -478,21 +499,27 @@ Public Class Form1
                     cmd.Parameters.AddWithValue("?", d1)
                 End If
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
             End If
         Next
 
         ' Runs after the write pass and deletes, by Lineid, every row whose amount reads "0".
         For i As Integer = 0 To DataGridView1.Rows.Count - 2 'CANT HAVE ZERO AMOUNT IN THE DATABASE
             Dim d5 As Object = DataGridView1.Rows(i).Cells(0).Value
-            If DataGridView1.Rows(i).Cells(4).Value = "0" Then
+            If Not IsDBNull(DataGridView1.Rows(i).Cells(4).Value) AndAlso DataGridView1.Rows(i).Cells(4).Value = "0" Then
                 Dim strdelete As Object = "Delete from Receipt where Lineid = ?;"
                 cmd = New OleDbCommand(strdelete, conn)
                 cmd.Parameters.AddWithValue("?", d5)
                 conn.Open()
-                cmd.ExecuteNonQuery()
-                conn.Close()
+                Try
+                    cmd.ExecuteNonQuery()
+                Finally
+                    conn.Close()
+                End Try
             End If
         Next
         ' Reload so originalctr, the flags and the highlighting match the saved table.

@@ -77,6 +77,10 @@ Namespace Global.System.Data.OleDb
         Public Function GetValue(ordinal As Integer) As Object
             Return Reader.GetValue(ordinal)
         End Function
+
+        Public Sub Close()
+            Reader.Close()
+        End Sub
     End Class
 
     Public Class OleDbDataAdapter

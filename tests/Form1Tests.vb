@@ -73,6 +73,31 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Sub SaveAfterASortTellsNewRowsByLineidAndTakesEmptyCells()
+        Dim f = Start(), g = Grid(f)
+        g.CurrentCell = g.Rows(2).Cells(2)
+        Enter(g, 2, 2, "A1")
+        Enter(g, 2, 4, 25D)
+        g.CurrentCell = g.Rows(3).Cells(1)
+        g.Sort(g.Columns(3), ComponentModel.ListSortDirection.Ascending)
+        Assert.True(IsDBNull(g.Rows(4).Cells(1).Value))
+        Click(f, "Button1")
+        Dim t = Run("SELECT DateofSale, Booth, Item, SalesAmt FROM Receipt WHERE DateofSale >= ? ORDER BY Lineid", Today.ToString("yyyyMM01"))
+        Assert.Equal(3, t.Rows.Count)
+        Assert.Equal({Today.ToString("yyyyMM01"), "A1", "", 25D}, t.Rows(2).ItemArray)
+    End Sub
+
+    <Fact>
+    Sub AReportThatFailsClosesItsFilesAndTheConnection()
+        Run("UPDATE Receipt SET Item = NULL WHERE Item = 'Oak chair'")
+        Dim f = Start()
+        Assert.ThrowsAny(Of Exception)(Sub() Click(f, "Button4"))
+        Run("UPDATE Receipt SET Item = 'Oak chair' WHERE Item IS NULL")
+        Click(f, "Button4")
+        Assert.Contains("Oak chair", IO.File.ReadAllText("C:/IXMEBEX/REPORTS/Sales.txt"))
+    End Sub
+
+    <Fact>
     Sub ReportWritesAStatementPerBoothAndTheSummaryTwice()
         Booth("B2", "Books", 150)
         Receipt(Today, "B2", "Atlas set", 1000, 1)
