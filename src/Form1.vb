@@ -43,7 +43,7 @@ Public Class Form1
         DSX(LastDateUsed)
         DSX(s2)
         ' Status sorts first, so rows with status 0 (booth not in Booths) group at the top.
-        cmd = New OleDbCommand("Select * FROM Receipt" & " " & "WHERE dateofsale >= ? And dateofsale <= ? ORDER BY Status, dateofsale, Booth", conn)
+        cmd = New OleDbCommand("Select * FROM Receipt WHERE dateofsale >= ? And dateofsale <= ? ORDER BY Status, dateofsale, Booth", conn)
         cmd.Parameters.AddWithValue("?", LastDateUsed)
         cmd.Parameters.AddWithValue("?", s2)
         Dim da = New OleDbDataAdapter()
@@ -99,7 +99,7 @@ Public Class Form1
         DSX(s2)
         ' Sorted by booth, then date, so each booth's rows are contiguous. The loop starts a new
         ' statement whenever the booth changes.
-        cmd = New OleDbCommand("Select * FROM Receipt" & " " & "WHERE dateofsale >= ? AND dateofsale <= ? ORDER BY Booth, DateofSale", conn)
+        cmd = New OleDbCommand("Select * FROM Receipt WHERE dateofsale >= ? AND dateofsale <= ? ORDER BY Booth, DateofSale", conn)
         cmd.Parameters.AddWithValue("?", s)
         cmd.Parameters.AddWithValue("?", s2)
         Dim da = New OleDbDataAdapter()
@@ -114,12 +114,8 @@ Public Class Form1
         ' Finally closes the files and the connection even when a row cannot be printed, so that
         ' Save and the next report can open them again.
         Try
-            Dim SRPT As String = ""
-            SRPT = SalesReport
-            fs = New IO.StreamWriter(SRPT)
-            Dim SUMRPT As String = ""
-            SUMRPT = SumryReport
-            ft = New IO.StreamWriter(SUMRPT)
+            fs = New IO.StreamWriter(SalesReport)
+            ft = New IO.StreamWriter(SumryReport)
 
             DataGridView1.DataSource = dt
             DataGridView1.Columns(0).Visible = False
@@ -218,7 +214,7 @@ Public Class Form1
     Private Sub Getname(h2 As String)
         h3 = ""
         a2 = 0
-        cmd = New OleDbCommand("Select * FROM Booths" & " " & "WHERE Booth = ?", conn)
+        cmd = New OleDbCommand("Select * FROM Booths WHERE Booth = ?", conn)
         ' A null booth cell is sent as an empty string.
         cmd.Parameters.AddWithValue("?", If(h2, ""))
         Dim da = New OleDbDataAdapter()
@@ -386,7 +382,7 @@ Public Class Form1
         ' Same booth check as Save, run when booth maintenance is opened.
         For i As Integer = 0 To DataGridView1.Rows.Count - 2
             Dim b9 As Object = DataGridView1.Rows(i).Cells(2).Value
-            cmd = New OleDbCommand("Select * FROM Booths" & " " & "WHERE Booth = ?", conn)
+            cmd = New OleDbCommand("Select * FROM Booths WHERE Booth = ?", conn)
             cmd.Parameters.AddWithValue("?", If(b9, ""))
             Dim da = New OleDbDataAdapter()
             da.SelectCommand = cmd
@@ -429,7 +425,7 @@ Public Class Form1
         ' current before writing.
         For i As Integer = 0 To DataGridView1.Rows.Count - 2 'loop thru dgrid
             Dim b9 As Object = DataGridView1.Rows(i).Cells(2).Value
-            cmd = New OleDbCommand("Select * FROM Booths" & " " & "WHERE Booth = ?", conn)
+            cmd = New OleDbCommand("Select * FROM Booths WHERE Booth = ?", conn)
             cmd.Parameters.AddWithValue("?", If(b9, ""))
             Dim da = New OleDbDataAdapter()
             da.SelectCommand = cmd
@@ -479,7 +475,7 @@ Public Class Form1
                 ' Update field is stored as 0. Sorting moves rows, so their position does not tell.
                 If IsDBNull(d1) Then
                     d7 = 0
-                    str = "INSERT " & "Into [Receipt] (DateofSale, Booth, item, SalesAmt, [Status], [Update]) VALUES (?, ?, ?, ?, ?, ?)" & ";"
+                    str = "INSERT Into [Receipt] (DateofSale, Booth, item, SalesAmt, [Status], [Update]) VALUES (?, ?, ?, ?, ?, ?);"
                     cmd = New OleDbCommand(str, conn)
                     cmd.Parameters.AddWithValue("?", d2)
                     cmd.Parameters.AddWithValue("?", d3)
@@ -488,7 +484,7 @@ Public Class Form1
                     cmd.Parameters.AddWithValue("?", d6)
                     cmd.Parameters.AddWithValue("?", d7)
                 Else
-                    str = "Update" & " " & "Receipt Set" & " " & "Receipt.DateofSale=?, Receipt.Booth = ?, Receipt.item = ?, Receipt.SalesAmt=?, Receipt.Status=? where Lineid = ?;"
+                    str = "Update Receipt Set Receipt.DateofSale=?, Receipt.Booth = ?, Receipt.item = ?, Receipt.SalesAmt=?, Receipt.Status=? where Lineid = ?;"
                     cmd = New OleDbCommand(str, conn)
                     cmd.Parameters.AddWithValue("?", d2)
                     cmd.Parameters.AddWithValue("?", d3)

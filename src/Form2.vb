@@ -5,18 +5,13 @@ Public Class Form2
     Private ReadOnly conn As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=C:\IXMEBEX\DB\IXMEBEX1.accdb")
     Dim cmd As OleDbCommand
     Dim originalctr As Integer
-    ReadOnly Property Conn1 As System.Data.OleDb.OleDbConnection
-        Get
-            Return conn
-        End Get
-    End Property
 
     Private Sub Form2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         CenterToParent()
         GetNowx()
     End Sub
     Private Sub GetNowx()
-        cmd = New OleDbCommand("Select * FROM Booths ORDER BY Booth", Conn1)
+        cmd = New OleDbCommand("Select * FROM Booths ORDER BY Booth", conn)
         Dim adp As OleDbDataAdapter = New OleDbDataAdapter()
         adp.SelectCommand = cmd
         Dim ds As DataTable = New DataTable()
@@ -63,7 +58,7 @@ Public Class Form2
             Else
                 strQuery = "Update Booths Set Booths.Booth = ?, Booths.Desc = ?, Booths.Rent = ? where Booths.ID = ?;"
             End If
-            cmd = New OleDbCommand(strQuery, Conn1)
+            cmd = New OleDbCommand(strQuery, conn)
             ' OLE DB binds parameters by position, not name, so they must be added in the order of
             ' the ? marks.
             cmd.Parameters.AddWithValue("@Booth", mybooth)
@@ -74,12 +69,11 @@ Public Class Form2
                 cmd.Parameters.AddWithValue("@ID", myid)
             End If
 
-            Conn1.Open()
+            conn.Open()
             Try
-                Dim cmdText = cmd.CommandText
                 cmd.ExecuteNonQuery()
             Finally
-                Conn1.Close()
+                conn.Close()
             End Try
         Next
 
