@@ -8,13 +8,13 @@ Public Class Form1
     ReadOnly conn As OleDbConnection = New OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=C:\IXMEBEX\DB\IXMEBEX1.accdb")
     Dim cmd As OleDbCommand
     Dim originalctr As Integer
-    Dim ii As Integer
+    Dim column As Integer
     Dim LastDateUsed As String
     Dim mo As String
     Dim da As String
     Dim yr As String
-    Dim h3 As String
-    Dim a2 As Double
+    Dim boothName As String
+    Dim boothRent As Double
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         yr = DateTime.Today.ToString("yyyy")
@@ -24,8 +24,8 @@ Public Class Form1
         ' Dates are compared as YYYYMMDD text, so day 31 works as an upper bound for every month,
         ' including shorter ones.
         Dim s2 As String = yr + mo + "31" 'ending date
-        DSZ(s)
-        DSZ(s2)
+        ToGridDate(s)
+        ToGridDate(s2)
         TextBox2.Text = s
         TextBox3.Text = s2
         ' The range buttons build their dates from these fields, so they are kept at today's
@@ -33,15 +33,15 @@ Public Class Form1
         yr = DateTime.Today.ToString("yyyy")
         mo = DateTime.Today.ToString("MM")
         da = DateTime.Today.ToString("dd")
-        GetNowx()
+        LoadGrid()
     End Sub
-    Private Sub GetNowx()
+    Private Sub LoadGrid()
 
         Dim s As String = TextBox2.Text 'beginning date
         Dim s2 As String = TextBox3.Text 'ending date
         LastDateUsed = s
-        DSX(LastDateUsed)
-        DSX(s2)
+        ToSqlDate(LastDateUsed)
+        ToSqlDate(s2)
         ' Status sorts first, so rows with status 0 (booth not in Booths) group at the top.
         cmd = New OleDbCommand("Select * FROM Receipt WHERE dateofsale >= ? And dateofsale <= ? ORDER BY Status, dateofsale, Booth", conn)
         cmd.Parameters.AddWithValue("?", LastDateUsed)
@@ -71,32 +71,32 @@ Public Class Form1
         ' Index of the last row loaded from the table. The -2 skips the grid's trailing new-row
         ' placeholder.
         originalctr = DataGridView1.Rows.Count - 2
-        Dim a As Double
+        Dim total As Double
         For i As Integer = 0 To DataGridView1.Rows.Count - 2
-            a = a + DataGridView1.Rows(i).Cells(4).Value
+            total = total + DataGridView1.Rows(i).Cells(4).Value
             ' Status 0 marks a booth not found in Booths. The row is highlighted and its update
             ' flag is set so Save rewrites it.
             If DataGridView1.Rows(i).Cells(5).Value = 0 Then DataGridView1.Rows(i).Cells(2).Style.BackColor = Color.Red : DataGridView1.Rows(i).Cells(6).Value = "1" 'FIND AND HIGHLIGHT MISSING RECORDS
             ' Shows the stored YYYYMMDD date as MM/DD/YYYY. LastDateUsed ends up holding the last
             ' row's date in YYYYMMDD, which is the default for new rows.
-            DSZ(DataGridView1.Rows(i).Cells(1).Value)
+            ToGridDate(DataGridView1.Rows(i).Cells(1).Value)
             LastDateUsed = DataGridView1.Rows(i).Cells(1).Value
-            DSX(LastDateUsed)
+            ToSqlDate(LastDateUsed)
         Next
         ' Padded to 11 characters, the same as TextBox1's MaxLength.
-        TextBox1.Text = RSet(Format(a, "###,##0.00"), 11)
+        TextBox1.Text = RSet(Format(total, "###,##0.00"), 11)
     End Sub
     Private Sub Button1_Click(sender As Object, e As EventArgs)
     End Sub
     Private Sub Button2_Click(sender As Object, e As EventArgs)
-        GetNowx()
+        LoadGrid()
     End Sub
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click 'go to sort, insert, generate report
 
         Dim s As String = TextBox2.Text 'beginning date
         Dim s2 As String = TextBox3.Text 'ending date
-        DSX(s)
-        DSX(s2)
+        ToSqlDate(s)
+        ToSqlDate(s2)
         ' Sorted by booth, then date, so each booth's rows are contiguous. The loop starts a new
         ' statement whenever the booth changes.
         cmd = New OleDbCommand("Select * FROM Receipt WHERE dateofsale >= ? AND dateofsale <= ? ORDER BY Booth, DateofSale", conn)
@@ -120,11 +120,11 @@ Public Class Form1
             DataGridView1.DataSource = dt
             DataGridView1.Columns(0).Visible = False
             originalctr = DataGridView1.Rows.Count - 2
-            Dim b2 As Object = DataGridView1.Rows(0).Cells(2).Value
-            Getname(b2)
+            Dim booth As Object = DataGridView1.Rows(0).Cells(2).Value
+            Getname(booth)
 
             fs.WriteLine(TextBox2.Text + " to " + TextBox3.Text)
-            fs.WriteLine("Booth: " & b2 & "  " & h3)
+            fs.WriteLine("Booth: " & booth & "  " & boothName)
             fs.WriteLine(" ")
             fs.WriteLine("Date      Item                                                 Amount")
 
@@ -132,68 +132,68 @@ Public Class Form1
             ft.WriteLine(" ")
             ft.WriteLine("      Sales           10%          Rent           Due   Booth")
 
-            Dim minititle As String
+            Dim saleDate As String
             Dim item As String
             Dim SalesAmt As Double
-            Dim a As Double
-            Dim b As Double
-            Dim c As Double
+            Dim less10 As Double
+            Dim lessRent As Double
+            Dim net As Double
             Dim subtotal As Double
-            Dim au As Double
-            Dim av As Double
-            Dim aw As Double
+            Dim totalSales As Double
+            Dim totalLess10 As Double
+            Dim totalRent As Double
             For i As Integer = 0 To DataGridView1.Rows.Count - 2
 
-                minititle = DataGridView1.Rows(i).Cells(1).Value
-                minititle = minititle + Space(10 - minititle.Length)
+                saleDate = DataGridView1.Rows(i).Cells(1).Value
+                saleDate = saleDate + Space(10 - saleDate.Length)
                 item = DataGridView1.Rows(i).Cells(3).Value
                 item = item + Space(48 - item.Length)
                 SalesAmt = DataGridView1.Rows(i).Cells(4).Value
                 ' Booth changed: close out the previous booth's statement and summary line using its
-                ' subtotal and a2 rent, then print the header for the new booth.
-                If b2 <> DataGridView1.Rows(i).Cells(2).Value Then
-                    ' a is minus the 10% commission, b is minus rent, and c is net. Example: sales
-                    ' 1,000.00 and rent 150.00 give a = -100.00, b = -150.00 and c = 750.00. The
-                    ' summary Due column prints subtotal - c = 250.00.
-                    a = subtotal * -0.1 : b = a2 * -1 : c = subtotal + subtotal * -0.1 + a2 * -1
-                    au = au + subtotal : av = av + a : aw = aw + b
-                    ft.WriteLine(RSet(Format(subtotal, "###,##0.00"), 11) + "   " + RSet(Format(a * -1, "###,##0.00"), 11) + "   " + RSet(Format(b * -1, "###,##0.00"), 11) + "   " + RSet(Format(subtotal - c, "###,##0.00"), 11) + "   " & b2 & "  " & h3)
+                ' subtotal and rent, then print the header for the new booth.
+                If booth <> DataGridView1.Rows(i).Cells(2).Value Then
+                    ' less10 and lessRent are negative. Example: sales 1,000.00 and rent 150.00 give
+                    ' less10 = -100.00, lessRent = -150.00 and net = 750.00. The summary Due column
+                    ' prints subtotal - net = 250.00.
+                    less10 = subtotal * -0.1 : lessRent = boothRent * -1 : net = subtotal + subtotal * -0.1 + boothRent * -1
+                    totalSales = totalSales + subtotal : totalLess10 = totalLess10 + less10 : totalRent = totalRent + lessRent
+                    ft.WriteLine(RSet(Format(subtotal, "###,##0.00"), 11) + "   " + RSet(Format(less10 * -1, "###,##0.00"), 11) + "   " + RSet(Format(lessRent * -1, "###,##0.00"), 11) + "   " + RSet(Format(subtotal - net, "###,##0.00"), 11) + "   " & booth & "  " & boothName)
                     fs.WriteLine(Space(40))
                     fs.WriteLine(Space(46) + "Total       " + RSet(Format(subtotal, "###,##0.00"), 11))
-                    fs.WriteLine(Space(46) + "Less 10%    " + RSet(Format(a, "###,##0.00"), 11))
-                    fs.WriteLine(Space(46) + "Less Rent   " + RSet(Format(b, "###,##0.00"), 11))
-                    fs.WriteLine(Space(46) + "Net         " + RSet(Format(c, "###,##0.00"), 11))
+                    fs.WriteLine(Space(46) + "Less 10%    " + RSet(Format(less10, "###,##0.00"), 11))
+                    fs.WriteLine(Space(46) + "Less Rent   " + RSet(Format(lessRent, "###,##0.00"), 11))
+                    fs.WriteLine(Space(46) + "Net         " + RSet(Format(net, "###,##0.00"), 11))
                     fs.WriteLine(ControlChars.FormFeed)
-                    b2 = DataGridView1.Rows(i).Cells(2).Value
-                    Getname(b2)
+                    booth = DataGridView1.Rows(i).Cells(2).Value
+                    Getname(booth)
                     subtotal = 0
                     fs.WriteLine(TextBox2.Text + " to " + TextBox3.Text)
-                    fs.WriteLine("Booth: " & b2 & "  " & h3)
+                    fs.WriteLine("Booth: " & booth & "  " & boothName)
                     fs.WriteLine(" ")
                     fs.WriteLine("Date      Item                                                 Amount")
                 End If
                 subtotal = subtotal + SalesAmt
-                fs.WriteLine(minititle + item + RSet(Format(SalesAmt, "###,##0.00"), 11))
+                fs.WriteLine(saleDate + item + RSet(Format(SalesAmt, "###,##0.00"), 11))
             Next
             ' Same close-out for the last booth, since no later booth change triggers it.
-            a = subtotal * -0.1 : b = a2 * -1 : c = subtotal + subtotal * -0.1 + a2 * -1
-            au = au + subtotal : av = av + a : aw = aw + b
-            ft.WriteLine(RSet(Format(subtotal, "###,##0.00"), 11) + "   " + RSet(Format(a * -1, "###,##0.00"), 11) + "   " + RSet(Format(b * -1, "###,##0.00"), 11) + "   " + RSet(Format(subtotal - c, "###,##0.00"), 11) + "   " & b2 & " " & h3)
+            less10 = subtotal * -0.1 : lessRent = boothRent * -1 : net = subtotal + subtotal * -0.1 + boothRent * -1
+            totalSales = totalSales + subtotal : totalLess10 = totalLess10 + less10 : totalRent = totalRent + lessRent
+            ft.WriteLine(RSet(Format(subtotal, "###,##0.00"), 11) + "   " + RSet(Format(less10 * -1, "###,##0.00"), 11) + "   " + RSet(Format(lessRent * -1, "###,##0.00"), 11) + "   " + RSet(Format(subtotal - net, "###,##0.00"), 11) + "   " & booth & " " & boothName)
             fs.WriteLine(Space(40))
             fs.WriteLine(Space(46) + "Total       " + RSet(Format(subtotal, "###,##0.00"), 11))
-            fs.WriteLine(Space(46) + "Less 10%    " + RSet(Format(a, "###,##0.00"), 11))
-            fs.WriteLine(Space(46) + "Less Rent   " + RSet(Format(b, "###,##0.00"), 11))
-            fs.WriteLine(Space(46) + "Net         " + RSet(Format(c, "###,##0.00"), 11))
+            fs.WriteLine(Space(46) + "Less 10%    " + RSet(Format(less10, "###,##0.00"), 11))
+            fs.WriteLine(Space(46) + "Less Rent   " + RSet(Format(lessRent, "###,##0.00"), 11))
+            fs.WriteLine(Space(46) + "Net         " + RSet(Format(net, "###,##0.00"), 11))
             fs.WriteLine(ControlChars.FormFeed)
             fs.WriteLine("-------------------------------------------------------------------------")
             ' Commission and rent totals were gathered as negatives and are flipped to print as
             ' positive.
-            av = av * -1 : aw = aw * -1
+            totalLess10 = totalLess10 * -1 : totalRent = totalRent * -1
             ' The final Due total is the rent total plus 6% of all sales, not the sum of the per-booth
             ' Due column. Example: sales 10,000.00 and rent 1,500.00 print 2,100.00.
-            Dim ay As Double = au * 0.06
+            Dim sixPercent As Double = totalSales * 0.06
             ft.WriteLine(Space(40))
-            ft.WriteLine(RSet(Format(au, "###,##0.00"), 11) + "   " + RSet(Format(av, "###,##0.00"), 11) + "   " + RSet(Format(aw, "###,##0.00"), 11) + "   " + RSet(Format(aw + ay, "###,##0.00"), 11))
+            ft.WriteLine(RSet(Format(totalSales, "###,##0.00"), 11) + "   " + RSet(Format(totalLess10, "###,##0.00"), 11) + "   " + RSet(Format(totalRent, "###,##0.00"), 11) + "   " + RSet(Format(totalRent + sixPercent, "###,##0.00"), 11))
             fs.Close()
             ft.Close()
             ' Started only after both writers are closed, so the report files are complete on disk.
@@ -203,20 +203,20 @@ Public Class Form1
             ft?.Close()
             conn.Close()
         End Try
-        GetNowx()
+        LoadGrid()
 
     End Sub
     ''' <summary>
-    ''' Loads the booth's name into h3 and its rent into a2 from columns 2 and 3 of Booths. Both are
-    ''' reset first, so an unknown booth prints a blank name and zero rent. The empty Catch covers
-    ''' the case where no row is found.
+    ''' Loads the booth's name into boothName and its rent into boothRent from columns 2 and 3 of
+    ''' Booths. Both are reset first, so an unknown booth prints a blank name and zero rent. The
+    ''' empty Catch covers the case where no row is found.
     ''' </summary>
-    Private Sub Getname(h2 As String)
-        h3 = ""
-        a2 = 0
+    Private Sub Getname(booth As String)
+        boothName = ""
+        boothRent = 0
         cmd = New OleDbCommand("Select * FROM Booths WHERE Booth = ?", conn)
         ' A null booth cell is sent as an empty string.
-        cmd.Parameters.AddWithValue("?", If(h2, ""))
+        cmd.Parameters.AddWithValue("?", If(booth, ""))
         Dim da = New OleDbDataAdapter()
         da.SelectCommand = cmd
         Dim dt = New DataTable()
@@ -225,42 +225,42 @@ Public Class Form1
 
         myReader.Read()
         Try
-            h3 = myReader.GetValue(2)
-            a2 = myReader.GetValue(3)
+            boothName = myReader.GetValue(2)
+            boothRent = myReader.GetValue(3)
         Catch ex As Exception
         End Try
         myReader.Close()
     End Sub
-    Private Sub TextBox3_TextChanged(sender As Object, e As EventArgs) Handles TextBox3.LostFocus
-        GetNowx()
+    Private Sub TextBox3_LostFocus(sender As Object, e As EventArgs) Handles TextBox3.LostFocus
+        LoadGrid()
     End Sub
-    Private Sub DataGridView1_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellClick
+    Private Sub DataGridView1_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellClick
 
-        ii = DataGridView1.CurrentCell.ColumnIndex
+        column = DataGridView1.CurrentCell.ColumnIndex
         ' Clicking an empty date cell fills in the last date used.
-        If ii = 1 Then 'user entres but does not enter date, use last date used
+        If column = 1 Then 'user entres but does not enter date, use last date used
             If IsDBNull(DataGridView1.CurrentCell.Value) Then
                 Dim dd As Object = LastDateUsed
-                DSZ(dd)
+                ToGridDate(dd)
                 DataGridView1.CurrentCell.Value = dd
             End If
         End If
     End Sub
     Private Sub DataGridView1_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellEnter
-        ii = DataGridView1.CurrentCell.ColumnIndex
+        column = DataGridView1.CurrentCell.ColumnIndex
 
-        If ii = 2 AndAlso Not IsDBNull(DataGridView1.CurrentRow.Cells(1).Value) Then 'user enters
+        If column = 2 AndAlso Not IsDBNull(DataGridView1.CurrentRow.Cells(1).Value) Then 'user enters
             ' Entering the booth column records this row's date, converted to YYYYMMDD, as the
             ' default for the next new row.
             LastDateUsed = DataGridView1.CurrentRow.Cells(1).Value
-            DSX(LastDateUsed)
+            ToSqlDate(LastDateUsed)
         End If
 
-        If ii = 1 Then 'user tabs into, date empty then put in last date (maybe)
+        If column = 1 Then 'user tabs into, date empty then put in last date (maybe)
             If IsDBNull(DataGridView1.CurrentCell.Value) Then
-                ii = DataGridView1.CurrentCell.ColumnIndex
+                column = DataGridView1.CurrentCell.ColumnIndex
                 Dim dd As Object = LastDateUsed
-                DSZ(dd)
+                ToGridDate(dd)
                 DataGridView1.CurrentCell.Value = dd
             End If
         End If
@@ -287,12 +287,12 @@ Public Class Form1
                 ' Anything other than 10 characters is reverted to the last date used.
                 If d.length <> 10 Then
                     Dim incorrectdate As String = LastDateUsed
-                    DSZ(incorrectdate)
+                    ToGridDate(incorrectdate)
                     DataGridView1.CurrentRow.Cells(1).Value = incorrectdate
                     DataGridView1.CurrentRow.Cells(1).Selected = True
                 ElseIf d.substring(0, 2) < "01" Or d.substring(3, 2) < "01" Or d.substring(0, 2) > "12" Or d.substring(3, 2) > "31" Or d.substring(6, 4) < "2000" Or d.substring(6, 4) > "2050" Then
                     Dim incorrectdate As String = LastDateUsed
-                    DSZ(incorrectdate)
+                    ToGridDate(incorrectdate)
                     DataGridView1.CurrentRow.Cells(1).Value = incorrectdate
                     DataGridView1.CurrentRow.Cells(1).Selected = True
                 End If
@@ -306,28 +306,28 @@ Public Class Form1
     Private Sub Today_Click(sender As Object, e As EventArgs) Handles Today.Click
         Dim s As String = yr + mo + da 'beginning date
         Dim s2 As String = yr + mo + da 'ending date
-        DSZ(s)
-        DSZ(s2)
+        ToGridDate(s)
+        ToGridDate(s2)
         TextBox2.Text = s
         TextBox3.Text = s2
         yr = DateTime.Today.ToString("yyyy")
         mo = DateTime.Today.ToString("MM")
         da = DateTime.Today.ToString("dd")
 
-        GetNowx()
+        LoadGrid()
     End Sub
     Private Sub CM_Click(sender As Object, e As EventArgs) Handles CM.Click
         Dim s As String = yr + mo + "01"
         Dim s2 As String = yr + mo + "31"
-        DSZ(s)
-        DSZ(s2)
+        ToGridDate(s)
+        ToGridDate(s2)
         TextBox2.Text = s
         TextBox3.Text = s2
         yr = DateTime.Today.ToString("yyyy")
         mo = DateTime.Today.ToString("MM")
         da = DateTime.Today.ToString("dd")
 
-        GetNowx()
+        LoadGrid()
     End Sub
     Private Sub LM_Click(sender As Object, e As EventArgs) Handles LM.Click
         ' mo is text, and subtracting converts it to a number, so "03" becomes "2" and needs the
@@ -339,8 +339,8 @@ Public Class Form1
         End If
         Dim s As String = yr + mo + "01"
         Dim s2 As String = yr + mo + "31"
-        DSZ(s)
-        DSZ(s2)
+        ToGridDate(s)
+        ToGridDate(s2)
         TextBox2.Text = s
         TextBox3.Text = s2
         ' yr, mo and da are reset to today after each range button, because LM changes them.
@@ -348,42 +348,42 @@ Public Class Form1
         mo = DateTime.Today.ToString("MM")
         da = DateTime.Today.ToString("dd")
 
-        GetNowx()
+        LoadGrid()
     End Sub
     Private Sub YTD_Click(sender As Object, e As EventArgs) Handles YTD.Click
         Dim s As String = yr + "0101"
         Dim s2 As String = yr + "1231"
-        DSZ(s)
-        DSZ(s2)
+        ToGridDate(s)
+        ToGridDate(s2)
         TextBox2.Text = s
         TextBox3.Text = s2
         yr = DateTime.Today.ToString("yyyy")
         mo = DateTime.Today.ToString("MM")
         da = DateTime.Today.ToString("dd")
 
-        GetNowx()
+        LoadGrid()
     End Sub
     Private Sub PYTD_Click(sender As Object, e As EventArgs) Handles PYTD.Click
         Dim s As String = yr - 1 & "0101"
         Dim s2 As String = yr - 1 & "1231"
-        DSZ(s)
-        DSZ(s2)
+        ToGridDate(s)
+        ToGridDate(s2)
         TextBox2.Text = s
         TextBox3.Text = s2
         yr = DateTime.Today.ToString("yyyy")
         mo = DateTime.Today.ToString("MM")
         da = DateTime.Today.ToString("dd")
 
-        GetNowx()
+        LoadGrid()
     End Sub
 
     Private Sub Button2_Click_2(sender As Object, e As EventArgs) Handles Button2.Click
         Form2.Show()
         ' Same booth check as Save, run when booth maintenance is opened.
         For i As Integer = 0 To DataGridView1.Rows.Count - 2
-            Dim b9 As Object = DataGridView1.Rows(i).Cells(2).Value
+            Dim booth As Object = DataGridView1.Rows(i).Cells(2).Value
             cmd = New OleDbCommand("Select * FROM Booths WHERE Booth = ?", conn)
-            cmd.Parameters.AddWithValue("?", If(b9, ""))
+            cmd.Parameters.AddWithValue("?", If(booth, ""))
             Dim da = New OleDbDataAdapter()
             da.SelectCommand = cmd
             Dim dt = New DataTable()
@@ -403,17 +403,17 @@ Public Class Form1
     ''' Any value that is not exactly 10 characters is left as is. Callers use the ByRef change, not
     ''' the return value.
     ''' </summary>
-    Private Function DSX(ByRef D1 As String) As Object 'format date for sql YYYYMMDD
+    Private Function ToSqlDate(ByRef D1 As String) As Object 'format date for sql YYYYMMDD
         If D1.Length = 10 Then
             D1 = D1.Substring(6, 4) + D1.Substring(0, 2) + D1.Substring(3, 2)
             Return D1
         End If
     End Function
     ''' <summary>
-    ''' Reverse of DSX: an 8-character YYYYMMDD value becomes MM/DD/YYYY for the grid. Other lengths
-    ''' pass through, so calling it on a date that is already formatted changes nothing.
+    ''' Reverse of ToSqlDate: an 8-character YYYYMMDD value becomes MM/DD/YYYY for the grid. Other
+    ''' lengths pass through, so calling it on a date that is already formatted changes nothing.
     ''' </summary>
-    Private Function DSZ(ByRef D1 As String) As Object 'format date for datagrid MM/DD/YYYY
+    Private Function ToGridDate(ByRef D1 As String) As Object 'format date for datagrid MM/DD/YYYY
         If D1.Length = 8 Then
             D1 = D1.Substring(4, 2) + "/" + D1.Substring(6, 2) + "/" + D1.Substring(0, 4)
             Return D1
@@ -424,9 +424,9 @@ Public Class Form1
         ' First pass re-checks every booth against Booths, so status and the update flag are
         ' current before writing.
         For i As Integer = 0 To DataGridView1.Rows.Count - 2 'loop thru dgrid
-            Dim b9 As Object = DataGridView1.Rows(i).Cells(2).Value
+            Dim booth As Object = DataGridView1.Rows(i).Cells(2).Value
             cmd = New OleDbCommand("Select * FROM Booths WHERE Booth = ?", conn)
-            cmd.Parameters.AddWithValue("?", If(b9, ""))
+            cmd.Parameters.AddWithValue("?", If(booth, ""))
             Dim da = New OleDbDataAdapter()
             da.SelectCommand = cmd
             Dim dt = New DataTable()
@@ -442,57 +442,57 @@ Public Class Form1
         Next
 
         For i As Integer = 0 To DataGridView1.Rows.Count - 2 'loop thru DGV to find sql update
-            Dim d1 As Object = DataGridView1.Rows(i).Cells(0).Value
+            Dim myid As Object = DataGridView1.Rows(i).Cells(0).Value
 
-            Dim d2 As Object = DataGridView1.Rows(i).Cells(1).Value
-            Dim d3 As Object = DataGridView1.Rows(i).Cells(2).Value
-            Dim d4 As Object = DataGridView1.Rows(i).Cells(3).Value
-            Dim d5 As Object = DataGridView1.Rows(i).Cells(4).Value
-            Dim d6 As Object = DataGridView1.Rows(i).Cells(5).Value
-            Dim d7 As Object = DataGridView1.Rows(i).Cells(6).Value
+            Dim mydate As Object = DataGridView1.Rows(i).Cells(1).Value
+            Dim mybooth As Object = DataGridView1.Rows(i).Cells(2).Value
+            Dim myitem As Object = DataGridView1.Rows(i).Cells(3).Value
+            Dim myamount As Object = DataGridView1.Rows(i).Cells(4).Value
+            Dim mystatus As Object = DataGridView1.Rows(i).Cells(5).Value
+            Dim myupdate As Object = DataGridView1.Rows(i).Cells(6).Value
 
             ' Booth is cut to 4 characters and item to 40 before writing. Empty ones are written as
             ' empty text, an empty date as the last date used, and a row with an empty amount is
             ' not written.
-            If IsDBNull(d2) Then d2 = LastDateUsed
-            If IsDBNull(d3) Then d3 = ""
-            If IsDBNull(d4) Then d4 = ""
-            If IsDBNull(d5) Then d5 = 0
-            If d3.Length > 4 Then
-                d3 = d3.Substring(0, 4)
+            If IsDBNull(mydate) Then mydate = LastDateUsed
+            If IsDBNull(mybooth) Then mybooth = ""
+            If IsDBNull(myitem) Then myitem = ""
+            If IsDBNull(myamount) Then myamount = 0
+            If mybooth.Length > 4 Then
+                mybooth = mybooth.Substring(0, 4)
             End If
-            If d4.Length > 40 Then
-                d4 = d4.Substring(0, 40)
+            If myitem.Length > 40 Then
+                myitem = myitem.Substring(0, 40)
             End If
 
-            DSX(d2)
+            ToSqlDate(mydate)
 
             Dim str As String
             ' Only flagged rows with an amount above zero are written. Zero-amount rows are
             ' handled by the delete pass below.
-            If d7 = "1" AndAlso d5 > 0 Then
+            If myupdate = "1" AndAlso myamount > 0 Then
                 ' Rows typed in by the user have no Lineid yet, so they are inserted, and their
                 ' Update field is stored as 0. Sorting moves rows, so their position does not tell.
-                If IsDBNull(d1) Then
-                    d7 = 0
+                If IsDBNull(myid) Then
+                    myupdate = 0
                     str = "INSERT Into [Receipt] (DateofSale, Booth, item, SalesAmt, [Status], [Update]) VALUES (?, ?, ?, ?, ?, ?);"
                     cmd = New OleDbCommand(str, conn)
-                    cmd.Parameters.AddWithValue("?", d2)
-                    cmd.Parameters.AddWithValue("?", d3)
-                    cmd.Parameters.AddWithValue("?", d4)
-                    cmd.Parameters.AddWithValue("?", d5)
-                    cmd.Parameters.AddWithValue("?", d6)
-                    cmd.Parameters.AddWithValue("?", d7)
+                    cmd.Parameters.AddWithValue("?", mydate)
+                    cmd.Parameters.AddWithValue("?", mybooth)
+                    cmd.Parameters.AddWithValue("?", myitem)
+                    cmd.Parameters.AddWithValue("?", myamount)
+                    cmd.Parameters.AddWithValue("?", mystatus)
+                    cmd.Parameters.AddWithValue("?", myupdate)
                 Else
                     str = "Update Receipt Set Receipt.DateofSale=?, Receipt.Booth = ?, Receipt.item = ?, Receipt.SalesAmt=?, Receipt.Status=? where Lineid = ?;"
                     cmd = New OleDbCommand(str, conn)
-                    cmd.Parameters.AddWithValue("?", d2)
-                    cmd.Parameters.AddWithValue("?", d3)
-                    cmd.Parameters.AddWithValue("?", d4)
-                    cmd.Parameters.AddWithValue("?", d5)
-                    cmd.Parameters.AddWithValue("?", d6)
+                    cmd.Parameters.AddWithValue("?", mydate)
+                    cmd.Parameters.AddWithValue("?", mybooth)
+                    cmd.Parameters.AddWithValue("?", myitem)
+                    cmd.Parameters.AddWithValue("?", myamount)
+                    cmd.Parameters.AddWithValue("?", mystatus)
                     ' Existing rows are matched by Lineid, read from hidden column 0.
-                    cmd.Parameters.AddWithValue("?", d1)
+                    cmd.Parameters.AddWithValue("?", myid)
                 End If
                 conn.Open()
                 Try
@@ -505,11 +505,11 @@ Public Class Form1
 
         ' Runs after the write pass and deletes, by Lineid, every row whose amount reads "0".
         For i As Integer = 0 To DataGridView1.Rows.Count - 2 'CANT HAVE ZERO AMOUNT IN THE DATABASE
-            Dim d5 As Object = DataGridView1.Rows(i).Cells(0).Value
+            Dim myid As Object = DataGridView1.Rows(i).Cells(0).Value
             If Not IsDBNull(DataGridView1.Rows(i).Cells(4).Value) AndAlso DataGridView1.Rows(i).Cells(4).Value = "0" Then
                 Dim strdelete As Object = "Delete from Receipt where Lineid = ?;"
                 cmd = New OleDbCommand(strdelete, conn)
-                cmd.Parameters.AddWithValue("?", d5)
+                cmd.Parameters.AddWithValue("?", myid)
                 conn.Open()
                 Try
                     cmd.ExecuteNonQuery()
@@ -519,7 +519,7 @@ Public Class Form1
             End If
         Next
         ' Reload so originalctr, the flags and the highlighting match the saved table.
-        GetNowx()
+        LoadGrid()
 
     End Sub
 End Class

@@ -8,20 +8,20 @@ Public Class Form2
 
     Private Sub Form2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         CenterToParent()
-        GetNowx()
+        LoadGrid()
     End Sub
-    Private Sub GetNowx()
+    Private Sub LoadGrid()
         cmd = New OleDbCommand("Select * FROM Booths ORDER BY Booth", conn)
         Dim adp As OleDbDataAdapter = New OleDbDataAdapter()
         adp.SelectCommand = cmd
-        Dim ds As DataTable = New DataTable()
-        adp.Fill(ds)
+        Dim dt As DataTable = New DataTable()
+        adp.Fill(dt)
         ' Mono's grid drops a row typed into its own new row, so a blank row of the table stands in
         ' for it, and CellValueChanged adds the next one. Column Blank marks it, so that a sorted
         ' grid keeps it last.
-        ds.DefaultView.AllowNew = False : ds.Rows.Add()
-        ds.Columns.Add("Blank", GetType(Integer), "IIF(ID IS NULL AND Booth IS NULL AND [Desc] IS NULL AND Rent IS NULL, 1, 0)")
-        DataGridView1.DataSource = ds
+        dt.DefaultView.AllowNew = False : dt.Rows.Add()
+        dt.Columns.Add("Blank", GetType(Integer), "IIF(ID IS NULL AND Booth IS NULL AND [Desc] IS NULL AND Rent IS NULL, 1, 0)")
+        DataGridView1.DataSource = dt
         DataGridView1.Columns(0).Visible = False
         DataGridView1.Columns(4).Visible = False
 
