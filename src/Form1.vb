@@ -7,7 +7,6 @@ Public Class Form1
     ReadOnly TestPrinter As String = "C:\IXMEBEX\REPORTS\Test.txt"
     ReadOnly conn As OleDbConnection = New OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=C:\IXMEBEX\DB\IXMEBEX1.accdb")
     Dim cmd As OleDbCommand
-    Dim originalctr As Integer
     Dim column As Integer
     Dim LastDateUsed As String
     Dim mo As String
@@ -68,9 +67,6 @@ Public Class Form1
         DataGridView1.Columns(1).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
         DataGridView1.Columns(2).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
         DataGridView1.Columns(3).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
-        ' Index of the last row loaded from the table. The -2 skips the grid's trailing new-row
-        ' placeholder.
-        originalctr = DataGridView1.Rows.Count - 2
         Dim total As Double
         For i As Integer = 0 To DataGridView1.Rows.Count - 2
             total = total + DataGridView1.Rows(i).Cells(4).Value
@@ -119,7 +115,6 @@ Public Class Form1
 
             DataGridView1.DataSource = dt
             DataGridView1.Columns(0).Visible = False
-            originalctr = DataGridView1.Rows.Count - 2
             Dim booth As Object = DataGridView1.Rows(0).Cells(2).Value
             Getname(booth)
 
@@ -518,7 +513,7 @@ Public Class Form1
                 End Try
             End If
         Next
-        ' Reload so originalctr, the flags and the highlighting match the saved table.
+        ' Reload so the flags and the highlighting match the saved table.
         LoadGrid()
 
     End Sub

@@ -4,7 +4,6 @@ Public Class Form2
 
     Private ReadOnly conn As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=C:\IXMEBEX\DB\IXMEBEX1.accdb")
     Dim cmd As OleDbCommand
-    Dim originalctr As Integer
 
     Private Sub Form2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         CenterToParent()
@@ -27,10 +26,6 @@ Public Class Form2
 
         DataGridView1.Columns(3).DefaultCellStyle.Format = "C"
         DataGridView1.Columns(3).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-        ' The grid ends with an empty new-row placeholder, so this is the index of the last loaded
-        ' row. Rows above it were added in the grid. Example: 5 loaded rows give Count 6 and
-        ' originalctr 4.
-        originalctr = DataGridView1.Rows.Count - 2
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
